@@ -57,6 +57,10 @@ Public Class Config
 
     Public Sub WriteConfig()
 
+        INIWrite("General", "ActMailFieldName", ActMailFieldName)
+        INIWrite("General", "AttachedMailsFolder", AttachedMailsFolder)
+        INIWrite("General", "TempMailsFolder", TempMailsFolder)
+        INIWrite("General", "ScanInterval", CStr(ScanInterval))
 
     End Sub
 
