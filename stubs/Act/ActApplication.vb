@@ -65,15 +65,20 @@ Namespace Act.UI
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
-            OnActivated(e)
+            ShowRecords()
+        End Sub
+
+        ''' <summary>A modal dialog disables the window while it is open.</summary>
+        Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
+            MyBase.OnEnabledChanged(e)
+            If Enabled Then ShowRecords()
         End Sub
 
         ''' <summary>
         ''' Lists the current lookups' records with their access, record manager and accessors, as
-        ''' the host's own list does, each time the window comes to the front (after a dialog too).
+        ''' the host's own list does: at the start and again when a dialog has closed.
         ''' </summary>
-        Protected Overrides Sub OnActivated(ByVal e As EventArgs)
-            MyBase.OnActivated(e)
+        Private Sub ShowRecords()
             Records.Items.Clear()
             Dim Lookups As IEnumerable() = {CurrentContactList,
                 If(CurrentCompanyList, ActFramework.Companies.GetCompanies(Nothing)),
