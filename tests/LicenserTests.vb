@@ -13,7 +13,7 @@ Public Class LicenserTests
         End Try
     End Function
 
-    Private Shared Function KeyFile(ByVal Name3 As String, ByVal RegKey As String) As String
+    Friend Shared Function KeyFile(ByVal Name3 As String, ByVal RegKey As String) As String
         Return "<license><name1>Muster GmbH</name1><name2>Bonn</name2><name3>" & Name3 & "</name3><regkey>" & RegKey & "</regkey></license>"
     End Function
 

@@ -39,8 +39,7 @@ Public Class PluginTests
     <Fact>
     Public Sub Logon_LeavesAnUnlicensedKeyValid_AndAClickWithAnInvalidKeyWarnsFirst()
         Directory.CreateDirectory(PlugIns)
-        File.WriteAllText(Path.Combine(PlugIns, ActManager.KeyFileName),
-            "<license><name1>Muster GmbH</name1><name2></name2><name3></name3><regkey>ABCD-0C02-625A-1388</regkey></license>")
+        File.WriteAllText(Path.Combine(PlugIns, ActManager.KeyFileName), LicenserTests.KeyFile("", "ABCD-0C02-625A-1388"))
         Try
             Using H As New TestHost(Version:=20)
                 Assert.Equal(5, H.Plugin.AM.gLicenser.KeyData.VersionMajor)

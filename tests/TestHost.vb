@@ -1,6 +1,4 @@
 Imports Act.Framework.Contacts
-Imports Act.Framework.Companies
-Imports Act.Framework.Groups
 Imports Act.Framework.MutableEntities
 Imports Act.Framework.Teams
 Imports Act.Framework.Users

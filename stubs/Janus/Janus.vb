@@ -41,8 +41,7 @@ Namespace Janus.Windows.GridEX
         ''' <summary>Makes a column for each column of the bound table: a tick box for Boolean ones.</summary>
         Public Sub RetrieveStructure()
             Columns.Clear()
-            Dim Table As DataTable = If(TryCast(DataSource, DataTable), CType(DataSource, DataSet).Tables(DataMember))
-            For Each DC As DataColumn In Table.Columns
+            For Each DC As DataColumn In CType(DataSource, DataTable).Columns
                 Dim Column As DataGridViewColumn = If(DC.DataType Is GetType(Boolean), New DataGridViewCheckBoxColumn, New DataGridViewTextBoxColumn)
                 Column.Name = DC.ColumnName
                 Column.HeaderText = DC.ColumnName
