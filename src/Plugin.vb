@@ -32,6 +32,7 @@ Public Class Plugin
         End If
         Dim AModal As New formMain(AM, Source.Contact)
         AModal.ShowDialog(Form.ActiveForm)
+        AModal.Dispose()
     End Sub
 
     Public Sub ButtonCompanyClick(ByVal Text As String)
@@ -46,6 +47,7 @@ Public Class Plugin
         End If
         Dim Modal As New formMain(AM, Source.Company)
         Modal.ShowDialog(Form.ActiveForm)
+        Modal.Dispose()
     End Sub
 
     Public Sub ButtonGroupClick(ByVal Text As String)
@@ -60,6 +62,7 @@ Public Class Plugin
         End If
         Dim Modal As New formMain(AM, Source.Group)
         Modal.ShowDialog(Form.ActiveForm)
+        Modal.Dispose()
     End Sub
 
     ''' <summary>

@@ -334,7 +334,9 @@ Public Class formMain
                     Try
                         CO.SetRecordManager(NM)
                         CO.Update()
-                    Catch : End Try
+                    Catch ex As Exception
+                        MsgBox("Fehler : " & CO.FullName & " -> " & ex.Message, MsgBoxStyle.Exclamation, "Accessor Manager")
+                    End Try
                 End If
 
                 ' Only public person records get accessors, matching the note that user records
@@ -384,9 +386,10 @@ Public Class formMain
             Me.Refresh()
             Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            ' Whatever ends the run, the cursor is reset and the completion box below still
-            ' appears.
+            ' Whatever ends the run is reported, the cursor is reset and the completion box below
+            ' still appears.
             Me.Cursor = Cursors.Default
+            MsgBox("### " & ex.Message, MsgBoxStyle.Exclamation, "Accessor Manager")
         End Try
 
         Me.Cursor = Cursors.Default
@@ -478,7 +481,9 @@ Public Class formMain
                     Try
                         CO.SetRecordManager(NM)
                         CO.Update()
-                    Catch : End Try
+                    Catch ex As Exception
+                        MsgBox("Fehler : " & CO.Name & " -> " & ex.Message, MsgBoxStyle.Exclamation, "Accessor Manager")
+                    End Try
                 End If
 
                 Try
@@ -510,6 +515,7 @@ Public Class formMain
                     End If
 
                 Catch ex As Exception
+                    MsgBox("Fehler : " & CO.Name & " -> " & ex.Message, MsgBoxStyle.Exclamation, "Accessor Manager")
                 End Try
 
             Next
@@ -608,7 +614,9 @@ Public Class formMain
                     Try
                         CO.SetRecordManager(NM)
                         CO.Update()
-                    Catch : End Try
+                    Catch ex As Exception
+                        MsgBox("Fehler : " & CO.Name & " -> " & ex.Message, MsgBoxStyle.Exclamation, "Accessor Manager")
+                    End Try
                 End If
 
                 Try
@@ -640,6 +648,7 @@ Public Class formMain
 
 
                 Catch ex As Exception
+                    MsgBox("Fehler : " & CO.Name & " -> " & ex.Message, MsgBoxStyle.Exclamation, "Accessor Manager")
                 End Try
 
             Next

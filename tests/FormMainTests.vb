@@ -110,24 +110,29 @@ Public Class FormMainTests
     <Fact>
     Public Sub Texts_FollowTheLanguageAndTheSource()
         Dim Culture As CultureInfo = Thread.CurrentThread.CurrentUICulture
-        Dim NoteShown As Boolean
-        Dim Note As Action(Of formMain) = Sub(F) NoteShown = F.Controls("Label1").Visible
+        Dim NoteShown As Boolean, StartText As String = Nothing, ClearText As String = Nothing
+        ' The dialog is disposed once it closes, so its buttons are read while it is open.
+        Dim Note As Action(Of formMain) = Sub(F)
+                                              NoteShown = F.Controls("Label1").Visible
+                                              StartText = F.Controls("cmdStart").Text
+                                              ClearText = F.Controls("cmdClear").Text
+                                          End Sub
         Try
             Using H As New TestHost
                 H.Click(Contact, "AccessorManager", Note)
                 Dim Height As Integer = H.Dialog.Height
-                Assert.Equal("Limit current contact lookup with selected criteria", H.Dialog.Controls("cmdStart").Text)
+                Assert.Equal("Limit current contact lookup with selected criteria", StartText)
                 Assert.True(NoteShown)
 
                 H.Click(Group, "AccessorManager_Group", Note)
-                Assert.Equal("Remove limitations in current groups lookup", H.Dialog.Controls("cmdClear").Text)
+                Assert.Equal("Remove limitations in current groups lookup", ClearText)
                 Assert.False(NoteShown)
                 Assert.Equal(Height - 16, H.Dialog.Height)
 
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("de-DE")
-                H.Click(Company, "AccessorManager_CompanyList")
+                H.Click(Company, "AccessorManager_CompanyList", Note)
                 Assert.Equal("Benutzer und Teams auswählen (DEMO)", H.Dialog.Text)
-                Assert.Equal("Einschränkungen der aktuellen Suche komplett aufheben", H.Dialog.Controls("cmdClear").Text)
+                Assert.Equal("Einschränkungen der aktuellen Suche komplett aufheben", ClearText)
                 Assert.Equal(Height - 16, H.Dialog.Height)
             End Using
         Finally
