@@ -55,9 +55,9 @@ Public Class formMain
             lblManager.Text = "Set new recordmanager :"
             If SRC = AccessorManager.Source.Company Then
                 Label1.Visible = False
-                ' 16 is the height of Label1, which is hidden for companies and groups because the
-                ' user-record note applies only to contacts.
-                Me.Height -= 16
+                ' Label1 is hidden for companies and groups because the user-record note applies
+                ' only to contacts, and the form shrinks by its height.
+                Me.Height -= Label1.Height
                 cmdClear.Text = cmdClear.Text.Replace("#", "companies")
                 cmdStart.Text = cmdStart.Text.Replace("#", "companies")
             ElseIf SRC = AccessorManager.Source.Contact Then
@@ -65,7 +65,7 @@ Public Class formMain
                 cmdStart.Text = cmdStart.Text.Replace("#", "contact")
             ElseIf SRC = AccessorManager.Source.Group Then
                 Label1.Visible = False
-                Me.Height -= 16
+                Me.Height -= Label1.Height
                 cmdClear.Text = cmdClear.Text.Replace("#", "groups")
                 cmdStart.Text = cmdStart.Text.Replace("#", "groups")
             End If
@@ -73,7 +73,7 @@ Public Class formMain
         Else
             If SRC = AccessorManager.Source.Company Then
                 Label1.Visible = False
-                Me.Height -= 16
+                Me.Height -= Label1.Height
                 cmdClear.Text = cmdClear.Text.Replace("#", "Firmen")
                 cmdStart.Text = cmdStart.Text.Replace("#", "Firmen")
             ElseIf SRC = AccessorManager.Source.Contact Then
@@ -81,7 +81,7 @@ Public Class formMain
                 cmdStart.Text = cmdStart.Text.Replace("#", "Kontakt")
             ElseIf SRC = AccessorManager.Source.Group Then
                 Label1.Visible = False
-                Me.Height -= 16
+                Me.Height -= Label1.Height
                 cmdClear.Text = cmdClear.Text.Replace("#", "Gruppen")
                 cmdStart.Text = cmdStart.Text.Replace("#", "Gruppen")
             End If
